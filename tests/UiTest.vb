@@ -31,6 +31,7 @@ Public MustInherit Class UiTest
         File.WriteAllText(Data, Items)
         File.WriteAllText(Path.Combine(Folder, "Colors.txt"), "Blue" & vbLf & "Green" & vbLf & "Red" & vbLf)
         Main = StartCollect(Def)
+        Ticker.Start()
     End Sub
 
     Protected ReadOnly Property Def As String
@@ -51,6 +52,7 @@ Public MustInherit Class UiTest
             f.Dispose()
         Next
         Assert.Equal(0, Answers.Count)
+        Assert.DoesNotContain(Messages.ToArray(), Function(m) CStr(m).StartsWith("unexpected"))
     End Sub
 
     ''' <summary>
@@ -61,14 +63,14 @@ Public MustInherit Class UiTest
             Answers.Enqueue(loAnswer)
         Next
         Answered.AddRange(Application.OpenForms)
-        Ticker.Start()
     End Sub
 
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
-        If Answers.Count = 0 Then Ticker.Stop() : Exit Sub
         Dim f As Form = Application.OpenForms(Application.OpenForms.Count - 1)
-        If Answered.Contains(f) Or Not f.Visible Then Exit Sub
+        If f Is Main Or Answered.Contains(f) Or Not f.Visible Or Not f.Modal Then Exit Sub
         Answered.Add(f)
+        ' A window no answer was queued for is closed, and the test fails.
+        If Answers.Count = 0 Then Answers.Enqueue(New Action(Of Form)(Sub(x) x.Close())) : Messages.Add("unexpected " & f.Text)
         Dim loField As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         If Not loField Is Nothing Then Messages.Add(loField.GetValue(f))
         f.BeginInvoke(Answers.Dequeue(), f)
@@ -94,7 +96,7 @@ Public MustInherit Class UiTest
     Protected Shared Function OpenFile(ByVal asPath As String) As Action(Of Form)
         Return Sub(f)
                    For Each c As Control In f.Controls
-                       If TypeOf c Is ComboBox Then c.Text = asPath : Exit For
+                       If TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle <> ComboBoxStyle.DropDownList Then c.Text = asPath
                    Next
                    ClickButton(f, "Open")
                End Sub
