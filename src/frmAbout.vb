@@ -7,7 +7,7 @@ Public Class frmAbout
     End Sub
 
     Private Sub lnkURL_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkURL.LinkClicked
-        System.Diagnostics.Process.Start("http://www.contoso.example")
+        ShellOpen("http://www.contoso.example")
     End Sub
 
     Private Sub frmAbout_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

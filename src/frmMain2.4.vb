@@ -296,7 +296,7 @@ Partial Public Class frmMain2
 
     Private Sub mnuUpgrade_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuUpgrade.Click
         'Open upgrade page for program
-        Process.Start("http://www.vendor.example/upgrade/" + CollectionType + ".html")
+        ShellOpen("http://www.vendor.example/upgrade/" + CollectionType + ".html")
 
     End Sub
 

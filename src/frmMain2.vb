@@ -587,7 +587,7 @@ Partial Public Class frmMain2
     End Sub
 
     Private Sub mnuEditDefFile_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuEditDefFile.Click
-        Process.Start(CurrentDatabasePath)
+        ShellOpen(CurrentDatabasePath)
     End Sub
 
     Private Sub mnuStartOver_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuStartOver.Click
@@ -619,7 +619,7 @@ Partial Public Class frmMain2
     End Sub
 
     Private Sub mnuHelpContents_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpContents.Click
-        Process.Start(Path.Combine(Application.StartupPath, "Collect.htm"))
+        ShellOpen(Path.Combine(Application.StartupPath, "Collect.htm"))
     End Sub
 
     Private Sub mnuDebug_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDebug.Click

@@ -469,6 +469,18 @@ Public Module modMain
 	End Function
 
 	''' <summary>
+	''' Opens a file or an address with the desktop's program for it. Mono's shell execute does
+	''' not reach the desktop's opener on Linux, so xdg-open is then run directly.
+	''' </summary>
+	Public Sub ShellOpen(ByVal asTarget As String)
+		Try
+			Process.Start(asTarget)
+		Catch ex As System.ComponentModel.Win32Exception
+			Process.Start("xdg-open", """" & asTarget & """")
+		End Try
+	End Sub
+
+	''' <summary>
 	''' The number that ends a control name ("txt12" gives 12), or -1 when there is none.
 	''' </summary>
 	Public Function GetControlNumber(ByVal asName As String) As Integer

@@ -12,7 +12,7 @@ Public Class SearchTests
                End Sub
     End Function
 
-    Private Shared Function Type(ByVal asValue As String) As Action(Of Form)
+    Private Shared Function Reply(ByVal asValue As String) As Action(Of Form)
         Return Sub(f)
                    For Each c As Control In f.Controls
                        If TypeOf c Is TextBox Then c.Text = asValue
@@ -23,11 +23,11 @@ Public Class SearchTests
 
     <Fact>
     Public Sub FindAnythingListsItemsWithTheValueInAnySearchableField()
-        Answer(Type("COIN"))
+        Answer(Reply("COIN"))
         Main.mnuFindAnything.PerformClick()
         Assert.Equal("B2", ListItems())
         Assert.Equal("Items: 1", Main.StatusBarPanel1.Text)
-        Answer(Type("i"))
+        Answer(Reply("i"))
         Main.mnuFindAnything.PerformClick()
         Assert.Equal("A1,B2,C3", ListItems())
     End Sub
@@ -61,7 +61,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub NoMatchSaysSoAndListsEveryItem()
-        Answer(Type("nothing like it"), Click("OK"))
+        Answer(Reply("nothing like it"), Click("OK"))
         Main.mnuFindAnything.PerformClick()
         Assert.Equal("No Items matched your search.", Messages(0))
         Assert.Equal("A1,B2,C3", ListItems())
@@ -80,7 +80,7 @@ Public Class SearchTests
     Public Sub RebuildIndexWritesTheIndexFromTheDataFile()
         Dim lsIndex As String = Path.Combine(Folder, "sampleindex.txt")
         File.WriteAllText(lsIndex, "X9" & vbLf)
-        Answer(Type("coin"))
+        Answer(Reply("coin"))
         Main.mnuFindAnything.PerformClick()
         Main.mnuRebuildIndex.PerformClick()
         Assert.Equal("A1,B2,C3", Join(File.ReadAllLines(lsIndex), ","))

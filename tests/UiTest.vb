@@ -62,18 +62,29 @@ Public MustInherit Class UiTest
         For Each loAnswer As Action(Of Form) In aoAnswers
             Answers.Enqueue(loAnswer)
         Next
-        Answered.AddRange(Application.OpenForms)
     End Sub
 
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
-        Dim f As Form = Application.OpenForms(Application.OpenForms.Count - 1)
-        If f Is Main Or Answered.Contains(f) Or Not f.Visible Or Not f.Modal Then Exit Sub
+        Dim f As Form = Nothing
+        For Each loOpen As Form In Application.OpenForms
+            If loOpen.Visible And loOpen.Modal And Not Answered.Contains(loOpen) Then f = loOpen
+        Next
+        If f Is Nothing Then Exit Sub
         Answered.Add(f)
+        AddHandler f.VisibleChanged, Sub() If Not f.Visible Then Answered.Remove(f)
         ' A window no answer was queued for is closed, and the test fails.
         If Answers.Count = 0 Then Answers.Enqueue(New Action(Of Form)(Sub(x) x.Close())) : Messages.Add("unexpected " & f.Text)
         Dim loField As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         If Not loField Is Nothing Then Messages.Add(loField.GetValue(f))
-        f.BeginInvoke(Answers.Dequeue(), f)
+        Dim loAnswer As Action(Of Form) = CType(Answers.Dequeue(), Action(Of Form))
+        f.BeginInvoke(New Action(Sub()
+                                     Try
+                                         loAnswer(f)
+                                     Catch ex As Exception
+                                         Messages.Add("unexpected " & ex.ToString())
+                                         f.Close()
+                                     End Try
+                                 End Sub))
     End Sub
 
     ''' <summary>

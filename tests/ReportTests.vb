@@ -1,0 +1,119 @@
+Imports System.Drawing.Printing
+
+''' <summary>
+''' The reports, printing this item, choosing the printer and setting reports up.
+''' </summary>
+Public Class ReportTests
+    Inherits UiTest
+
+    Private Function Lines() As String
+        Return Join(Main.ReportLines.ToArray(), "|")
+    End Function
+
+    ''' <summary>
+    ''' Runs a menu item or toolbar button that previews a report and closes the preview.
+    ''' </summary>
+    Private Sub Preview(ByVal aoRun As Action)
+        Answer(Sub(f) f.Close())
+        aoRun()
+    End Sub
+
+    <Fact>
+    Public Sub AReportListsItsColumnsSortedByItsSortField()
+        File.WriteAllLines(Data, New String() {Split(Items, vbLf)(2), Split(Items, vbLf)(0), Split(Items, vbLf)(1)})
+        Assert.True(Main.mnuReports002.Visible)
+        Assert.False(Main.mnuReports003.Visible)
+        Assert.Equal("Items by title", Main.mnuReports001.Text)
+        Preview(AddressOf Main.mnuReports001.PerformClick)
+        Assert.Equal("Items by title|ID" & vbTab & "Title" & vbTab & "Category" & vbTab & "Price|A1" & vbTab & "FIRST BOOK" & vbTab & "Books" & vbTab & "$1.50|" & _
+            "B2" & vbTab & "SECOND" & vbTab & "Coins" & vbTab & "|C3" & vbTab & "THIRD" & vbTab & "Stamps" & vbTab, Lines())
+    End Sub
+
+    <Fact>
+    Public Sub ManyItemsRunOntoFurtherPages()
+        Dim loItems As New ArrayList
+        For i As Integer = 1 To 150
+            loItems.Add("ID=N" & CStr(i) & vbTab & "Title=T" & CStr(i))
+        Next
+        File.WriteAllLines(Data, CType(loItems.ToArray(GetType(String)), String()))
+        Preview(AddressOf Main.mnuReports002.PerformClick)
+        Dim loPreview As New PreviewPrintController
+        Main.PrintPreviewDialog1.Document.PrintController = loPreview
+        Main.PrintPreviewDialog1.Document.Print()
+        Assert.Equal(152, Main.ReportLines.Count)
+        Assert.True(loPreview.GetPreviewPageInfo().Length > 2)
+    End Sub
+
+    <Fact>
+    Public Sub TheDetailedReportShowsEveryFieldOfTheItemsOfTheSearch()
+        Preview(AddressOf Main.mnuDetailedReport.PerformClick)
+        Assert.StartsWith("Detailed report|ID: A1|Title: FIRST BOOK|Category: Books|Color: Blue, Red|Acquired: 1/2/2020|Price: $1.50|Quantity: 3|Signed: True|Notes: line one line two|Picture: ||ID: B2|", Lines())
+        FindDataname = "*"
+        FindDatavalue = "coin"
+        Preview(AddressOf Main.mnuDetailedReport.PerformClick)
+        Assert.Equal("Detailed report|ID: B2|Title: SECOND|Category: Coins|Color: |Acquired: |Price: |Quantity: |Signed: |Notes: old coin|Picture: |", Lines())
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewsTheDetailedReportOfTheSelectedItemOnly()
+        Main.lstItem.SelectedIndex = 2
+        Preview(Sub() Tool("Print"))
+        Assert.Equal("Detailed report|ID: C3|Title: THIRD|Category: Stamps|Color: |Acquired: |Price: |Quantity: |Signed: |Notes: |Picture: |", Lines())
+    End Sub
+
+    <Fact>
+    Public Sub TheChosenPrinterPrintsTheReport()
+        Dim lsPrinter As String = ""
+        Dim lsPdfs() As String = {Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), "/var/spool/cups-pdf/ANONYMOUS"}
+        Dim liBefore As Integer = CountFiles(lsPdfs)
+        Answer(Sub(f)
+                   For Each c As Control In f.Controls(0).Controls
+                       If TypeOf c Is ComboBox Then lsPrinter = c.Text
+                   Next
+                   ClickButton(f, "OK")
+               End Sub)
+        Main.mnuSelectPrinter.PerformClick()
+        Preview(AddressOf Main.mnuReports001.PerformClick)
+        Assert.Equal("PDF", lsPrinter)
+        Assert.Equal(lsPrinter, Main.PrintPreviewDialog1.Document.PrinterSettings.PrinterName)
+        ' What the preview's Print button does (Mono's preview leaves it undone).
+        Main.PrintPreviewDialog1.Document.PrintController = New StandardPrintController
+        Main.PrintPreviewDialog1.Document.Print()
+        For i As Integer = 1 To 100
+            If CountFiles(lsPdfs) > liBefore Then Exit For
+            Threading.Thread.Sleep(200)
+        Next
+        Assert.True(CountFiles(lsPdfs) > liBefore)
+    End Sub
+
+    Private Shared Function CountFiles(ByVal asFolders() As String) As Integer
+        Dim liCount As Integer = 0
+        For Each lsFolder As String In asFolders
+            If Directory.Exists(lsFolder) Then liCount = liCount + Directory.GetFiles(lsFolder).Length
+        Next
+        Return liCount
+    End Function
+
+    <Fact>
+    Public Sub SetupReportsWritesTheReportAndShowsItsMenu()
+        Dim lsLoaded As String = ""
+        Answer(Sub(f)
+                   Dim s As frmSetupDialog = CType(f, frmSetupDialog)
+                   lsLoaded = s.txtTitle.Text & "|" & Join(New ArrayList(s.chklstFields.CheckedItems).ToArray(), ",") & "|" & s.cboSortBy.Text
+                   s.cboReport.SelectedIndex = 2
+                   s.txtTitle.Text = "By price"
+                   ClickButton(f, "Save")
+                   s.chklstFields.SetItemChecked(5, True)
+                   s.chklstFields.SetItemChecked(0, True)
+                   s.cboSortBy.SelectedIndex = 5
+                   ClickButton(f, "Save")
+               End Sub, Click("OK"))
+        Main.mnuSetupReportDialog.PerformClick()
+        Assert.Equal("Items by title|ID,Title,Category,Price|Title", lsLoaded)
+        Assert.Equal("Enter a title and tick at least one field.", Messages(0))
+        Assert.Equal("ID,Price", GetIniValue(Def, "Report3", "Fields", ""))
+        Assert.Equal("Price", GetIniValue(Def, "Report3", "SortBy", ""))
+        Assert.True(Main.mnuReports003.Visible)
+        Assert.Equal("By price", Main.mnuReports003.Text)
+    End Sub
+End Class
