@@ -13,9 +13,7 @@ Public Class ImageTests
     ''' </summary>
     Private Sub Attach()
         Dim lsPng As String = Path.Combine(Folder, "photo.png")
-        Using loBitmap As New Bitmap(150, 120)
-            loBitmap.Save(lsPng, Imaging.ImageFormat.Png)
-        End Using
+        WritePng(lsPng)
         Tool("Edit")
         Answer(OpenFile(lsPng))
         Raise(Field("btnAddPic", 9), "OnClick", EventArgs.Empty)

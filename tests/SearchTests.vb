@@ -12,15 +12,6 @@ Public Class SearchTests
                End Sub
     End Function
 
-    Private Shared Function Reply(ByVal asValue As String) As Action(Of Form)
-        Return Sub(f)
-                   For Each c As Control In f.Controls
-                       If TypeOf c Is TextBox Then c.Text = asValue
-                   Next
-                   ClickButton(f, "OK")
-               End Sub
-    End Function
-
     <Fact>
     Public Sub FindAnythingListsItemsWithTheValueInAnySearchableField()
         Answer(Reply("COIN"))

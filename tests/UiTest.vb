@@ -102,6 +102,18 @@ Public MustInherit Class UiTest
     End Sub
 
     ''' <summary>
+    ''' An answer for an InputBox: types the value and clicks OK.
+    ''' </summary>
+    Protected Shared Function Reply(ByVal asValue As String) As Action(Of Form)
+        Return Sub(f)
+                   For Each c As Control In f.Controls
+                       If TypeOf c Is TextBox Then c.Text = asValue
+                   Next
+                   ClickButton(f, "OK")
+               End Sub
+    End Function
+
+    ''' <summary>
     ''' An answer for Mono's file dialog: types the path and opens it.
     ''' </summary>
     Protected Shared Function OpenFile(ByVal asPath As String) As Action(Of Form)
@@ -140,12 +152,19 @@ Public MustInherit Class UiTest
         Next
     End Sub
 
+    Protected Shared Sub WritePng(ByVal asPath As String)
+        Directory.CreateDirectory(Path.GetDirectoryName(asPath))
+        Using loBitmap As New Bitmap(150, 120)
+            loBitmap.Save(asPath, Imaging.ImageFormat.Png)
+        End Using
+    End Sub
+
     Protected Function Field(ByVal asType As String, ByVal aiNumber As Integer) As Control
         Return Main.GetControlByTypeAndNumber(asType, aiNumber)
     End Function
 
     Protected Function ListItems() As String
-        Return Join(New ArrayList(Main.lstItem.Items).ToArray(), ",")
+        Return Join(New ArrayList(Main.lstItem.Items).ToArray(), ",") & ""
     End Function
 
     Protected ReadOnly Property Mode As String
