@@ -51,6 +51,7 @@ Public MustInherit Class UiTest
         For Each f As Form In New ArrayList(Application.OpenForms)
             f.Dispose()
         Next
+        Directory.Delete(Folder, True)
         Assert.Equal(0, Answers.Count)
         Assert.DoesNotContain(Messages.ToArray(), Function(m) CStr(m).StartsWith("unexpected"))
     End Sub
