@@ -398,6 +398,10 @@ Partial Class frmMain2
         '
         Me.timerDebug.Interval = 1000
         '
+        'PrintPreviewDialog1
+        '
+        Me.PrintPreviewDialog1.ClientSize = New System.Drawing.Size(600, 700)
+        '
         'OpenFileDialog1
         '
         Me.OpenFileDialog1.Filter = "Images (*.bmp;*.gif;*.jpg;*.jpeg;*.png)|*.bmp;*.gif;*.jpg;*.jpeg;*.png|All files (*.*)|*.*"

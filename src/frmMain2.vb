@@ -773,23 +773,29 @@ Partial Public Class frmMain2
     End Sub
 
     ''' <summary>
-    ''' Draws as many report lines as fit on the page, each column in an equal share of the width.
+    ''' Draws as many report lines as fit on the page, each column in an equal share of the width
+    ''' (cut short to fit: Mono prints no text drawn into a rectangle or a clip).
     ''' </summary>
     Private Sub ReportPrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
-        Dim loFont As New Font(FontFamily.GenericSansSerif, 10)
-        Dim loTitleFont As New Font(FontFamily.GenericSansSerif, 14, FontStyle.Bold)
+        Dim loFont As Font
         Dim lsColumns() As String
+        Dim lsText As String
         Dim liTop As Single = e.MarginBounds.Top
         Dim liWidth As Single
         Dim i As Integer
         Do While ReportLine < ReportLines.Count
-            If liTop + loTitleFont.GetHeight(e.Graphics) > e.MarginBounds.Bottom Then Exit Do
+            If ReportLine = 0 Then loFont = New Font(FontFamily.GenericSansSerif, 14, FontStyle.Bold) Else loFont = New Font(FontFamily.GenericSansSerif, 10)
+            If liTop + loFont.GetHeight(e.Graphics) > e.MarginBounds.Bottom Then Exit Do
             lsColumns = Split(CStr(ReportLines(ReportLine)), vbTab)
             liWidth = e.MarginBounds.Width / lsColumns.Length
             For i = 0 To lsColumns.Length - 1
-                e.Graphics.DrawString(lsColumns(i), If(ReportLine = 0, loTitleFont, loFont), Brushes.Black, New RectangleF(e.MarginBounds.Left + i * liWidth, liTop, liWidth, loTitleFont.GetHeight(e.Graphics)))
+                lsText = lsColumns(i)
+                Do While Len(lsText) > 1 And e.Graphics.MeasureString(lsText, loFont).Width > liWidth
+                    lsText = Mid(lsText, 1, Len(lsText) - 1)
+                Loop
+                e.Graphics.DrawString(lsText, loFont, Brushes.Black, e.MarginBounds.Left + i * liWidth, liTop)
             Next
-            liTop = liTop + If(ReportLine = 0, loTitleFont, loFont).GetHeight(e.Graphics) * 1.2
+            liTop = liTop + loFont.GetHeight(e.Graphics) * 1.2
             ReportLine = ReportLine + 1
         Loop
         e.HasMorePages = ReportLine < ReportLines.Count
