@@ -80,11 +80,20 @@ Public Class ReportTests
         Main.PrintPreviewDialog1.Document.PrintController = New StandardPrintController
         Main.PrintPreviewDialog1.Document.Print()
         For i As Integer = 1 To 100
-            If CountFiles(lsPdfs) > liBefore Then Exit For
+            If NewestPdf(lsPdfs, liBefore) <> "" Then Exit For
             Threading.Thread.Sleep(200)
         Next
-        Assert.True(CountFiles(lsPdfs) > liBefore)
+        Dim loText As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & NewestPdf(lsPdfs, liBefore) & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Assert.Contains("Items by title", loText.StandardOutput.ReadToEnd())
     End Sub
+
+    ''' <summary>
+    ''' The newest PDF file in the folders, once there are more than aiBefore of them.
+    ''' </summary>
+    Private Shared Function NewestPdf(ByVal asFolders() As String, ByVal aiBefore As Integer) As String
+        If CountFiles(asFolders) <= aiBefore Then Return ""
+        Return asFolders.Where(AddressOf Directory.Exists).SelectMany(AddressOf Directory.GetFiles).OrderBy(AddressOf File.GetLastWriteTime).Last()
+    End Function
 
     Private Shared Function CountFiles(ByVal asFolders() As String) As Integer
         Dim liCount As Integer = 0
