@@ -595,9 +595,7 @@ Partial Public Class frmMain2
         If MsgBox("Delete every " & LCase(ItemName) & " of this collection?", MsgBoxStyle.YesNo, "Question") <> MsgBoxResult.Yes Then Exit Sub
         File.Delete(lsFiles & "data.txt")
         File.Delete(lsFiles & "index.txt")
-        FindDataname = ""
-        FindDatavalue = ""
-        LoadData()
+        mnuClearSearch_Click(sender, e)
     End Sub
 
     ''' <summary>
