@@ -116,6 +116,7 @@ Partial Public Class frmMain2
     Public Sub ReadData(ByVal asName As String)
         DataFileOpenRead()
         dr = New DataRecord
+        dr.Fields = New ArrayList
         Do While Not EOF(hDataIn)
             If DataFileReadRecord(dr, "", "") And dr.Name = asName Then Exit Do
             dr.Fields.Clear()
