@@ -65,7 +65,9 @@ Public Class ItemTests
         Press(Main, Keys.Escape)
         Assert.Equal("SELECT", Mode)
         Assert.Contains("Title=CHANGED", DataLine("A1"))
-        Assert.Equal("Save changes?,Save changes?,Save changes?", Join(Messages.ToArray(), ","))
+        Answer(Click("No"))
+        Press(Main, Keys.Escape)
+        Assert.Equal("Save changes?,Save changes?,Save changes?,Exit Collect?", Join(Messages.ToArray(), ","))
     End Sub
 
     <Fact>
