@@ -737,9 +737,8 @@ Partial Public Class frmMain2
             End If
         Loop
         DataFileClose()
-        If aiReport > 0 Then laRecords.Sort()
-
         If aiReport > 0 Then
+            laRecords.Sort()
             lsLine = ""
             For Each fld In laFields
                 lsLine = lsLine & vbTab & fld.DisplayName
@@ -776,6 +775,8 @@ Partial Public Class frmMain2
     ''' (cut short to fit: Mono prints no text drawn into a rectangle or a clip).
     ''' </summary>
     Private Sub ReportPrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
+        Dim loTitleFont As New Font(FontFamily.GenericSansSerif, 14, FontStyle.Bold)
+        Dim loLineFont As New Font(FontFamily.GenericSansSerif, 10)
         Dim loFont As Font
         Dim lsColumns() As String
         Dim lsText As String
@@ -783,7 +784,7 @@ Partial Public Class frmMain2
         Dim liWidth As Single
         Dim i As Integer
         Do While ReportLine < ReportLines.Count
-            If ReportLine = 0 Then loFont = New Font(FontFamily.GenericSansSerif, 14, FontStyle.Bold) Else loFont = New Font(FontFamily.GenericSansSerif, 10)
+            loFont = If(ReportLine = 0, loTitleFont, loLineFont)
             If liTop + loFont.GetHeight(e.Graphics) > e.MarginBounds.Bottom Then Exit Do
             lsColumns = Split(CStr(ReportLines(ReportLine)), vbTab)
             liWidth = e.MarginBounds.Width / lsColumns.Length
