@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Picks a day for a date field. The caller sets ControlToUpdate, which gets the day as a short
-''' date; the calendar starts on the day the box holds.
+''' date; the calendar starts on the day the box holds, when the calendar can show it.
 ''' </summary>
 Public Class frmCalendar
 
@@ -10,7 +10,7 @@ Public Class frmCalendar
         If Not AppIcon Is Nothing Then
             Me.Icon = AppIcon
         End If
-        If IsDate(ControlToUpdate.Text) Then
+        If IsDate(ControlToUpdate.Text) AndAlso CDate(ControlToUpdate.Text) >= MonthCalendar1.MinDate AndAlso CDate(ControlToUpdate.Text) <= MonthCalendar1.MaxDate Then
             MonthCalendar1.SetDate(CDate(ControlToUpdate.Text))
         End If
     End Sub

@@ -254,8 +254,9 @@ Partial Public Class frmMain2
     End Sub
 
     ''' <summary>
-    ''' Checks the page, copies chosen images into the images folder, writes the item and reloads
-    ''' the list with it selected. Returns False, with a message, when the item is refused.
+    ''' Applies the rule of the field being typed in, checks the page, copies chosen images into the
+    ''' images folder, writes the item and reloads the list with it selected. Returns False, with a
+    ''' message, when the item is refused.
     ''' </summary>
     Public Function SaveChanges(ByVal abCheckRequired As Boolean) As Boolean
         Dim i As Integer
@@ -265,6 +266,7 @@ Partial Public Class frmMain2
         Dim lsImages As String = StripBackSlash(PathName(CurrentDatabasePath)) & "\images\"
         Dim lsFile As String
 
+        LeaveActiveField()
         If abCheckRequired Then
             For i = 0 To aFieldDefinitions.Count - 1
                 fld = CType(aFieldDefinitions(i), FieldDefinition)
@@ -320,6 +322,25 @@ Partial Public Class frmMain2
 #End Region
 
 #Region " Field handlers "
+    ''' <summary>
+    ''' Applies the rule of the field that has the focus, as if it had been left.
+    ''' </summary>
+    Private Sub LeaveActiveField()
+        Dim ctl As Control = Me.ActiveControl
+        If ctl Is Nothing OrElse Not ctl.Parent Is pnlWork OrElse Not TypeOf ctl Is TextBox Then Exit Sub
+        Select Case CType(aFieldDefinitions(GetControlNumber(ctl.Name)), FieldDefinition).Type
+            Case "int"
+                ProcessFormatInteger(ctl, EventArgs.Empty)
+            Case "money"
+                ProcessFormatMoney(ctl, EventArgs.Empty)
+            Case "date"
+                ProcessDateTextbox(ctl, EventArgs.Empty)
+            Case "text", "image"
+            Case Else
+                ProcessGeneralTextbox(ctl, EventArgs.Empty)
+        End Select
+    End Sub
+
     Private Sub ProcessEnterTextbox(ByVal sender As Object, ByVal ev As EventArgs)
         EnterTextboxValue = CType(sender, Control).Text
         SetStatusMessage(GetControlNumber(CType(sender, Control).Name))
@@ -465,7 +486,7 @@ Partial Public Class frmMain2
             Case 3
                 AddItem(True)
             Case 4
-                Report(PrintPreviewDialog1, 0, True)
+                Report(Nothing, 0, True)
             Case 6
                 SelectItem(0)
             Case 7
@@ -479,7 +500,7 @@ Partial Public Class frmMain2
             Case 12
                 frmMain2_KeyDown(Me, New KeyEventArgs(Keys.Escape))
             Case 14
-                LoadData()
+                If mode = "select" Then LoadData()
         End Select
     End Sub
 
@@ -600,13 +621,21 @@ Partial Public Class frmMain2
     End Sub
 
     ''' <summary>
-    ''' Asks for the password twice and keeps it in the .def; an empty password removes it.
+    ''' Asks for the password twice and keeps it in the .def; an empty password, once confirmed,
+    ''' removes it. The InputBox gives "" for Cancel, so Cancel in either box changes nothing.
     ''' </summary>
     Private Sub mnuSetPassword_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSetPassword.Click
         Dim lsPassword As String = InputBox("New password (empty for none):", "Set password")
-        If InputBox("The password again:", "Set password") <> lsPassword Then
-            MsgBox("The two passwords differ.", MsgBoxStyle.OkOnly, "Info")
-            Exit Sub
+        Dim lsAgain As String
+        If lsPassword = "" Then
+            If GetIniValue(CurrentDatabasePath, "Collection", "Password", "") = "" OrElse MsgBox("Remove the password?", MsgBoxStyle.YesNo, "Question") <> MsgBoxResult.Yes Then Exit Sub
+        Else
+            lsAgain = InputBox("The password again:", "Set password")
+            If lsAgain = "" Then Exit Sub
+            If lsAgain <> lsPassword Then
+                MsgBox("The two passwords differ.", MsgBoxStyle.OkOnly, "Info")
+                Exit Sub
+            End If
         End If
         SaveIniValue(CurrentDatabasePath, "Collection", "Password", lsPassword)
     End Sub
@@ -702,10 +731,12 @@ Partial Public Class frmMain2
 #Region " Reports "
     ''' <summary>
     ''' Lays out report aiReport (0 is the detailed report, 1 to 20 the [ReportN] sections) for the
-    ''' items of the current search, or the selected item only, and previews it in aoPreview.
+    ''' items of the current search, or the selected item only, and previews it in aoPreview, or
+    ''' prints it on the chosen printer when aoPreview is Nothing.
     ''' </summary>
     Public Sub Report(ByVal aoPreview As PrintPreviewDialog, ByVal aiReport As Integer, ByVal abCurrentOnly As Boolean)
         Dim lsSection As String = "Report" & CStr(aiReport)
+        Dim lsSortBy As String = GetIniValue(CurrentDatabasePath, lsSection, "SortBy", "")
         Dim laFields As New ArrayList
         Dim laRecords As New ArrayList
         Dim loRecord As DataRecord
@@ -731,14 +762,15 @@ Partial Public Class frmMain2
             loRecord = New DataRecord
             If DataFileReadRecord(loRecord, FindDataname, FindDatavalue) Then
                 If Not abCurrentOnly Or loRecord.Name = CStr(lstItem.SelectedItem) Then
-                    loRecord.SortKey = GetFieldValue(loRecord, GetIniValue(CurrentDatabasePath, lsSection, "SortBy", ""))
+                    loRecord.SortKey = ReportSortKey(loRecord, lsSortBy)
                     laRecords.Add(loRecord)
                 End If
             End If
         Loop
         DataFileClose()
         If aiReport > 0 Then
-            laRecords.Sort()
+            ' With no sort field the items keep their order in the data file.
+            If lsSortBy <> "" Then laRecords.Sort()
             lsLine = ""
             For Each fld In laFields
                 lsLine = lsLine & vbTab & fld.DisplayName
@@ -762,9 +794,35 @@ Partial Public Class frmMain2
         loDocument.PrinterSettings = PrintDialog1.PrinterSettings
         AddHandler loDocument.BeginPrint, AddressOf ReportBeginPrint
         AddHandler loDocument.PrintPage, AddressOf ReportPrintPage
-        aoPreview.Document = loDocument
-        aoPreview.ShowDialog()
+        If aoPreview Is Nothing Then
+            loDocument.Print()
+        Else
+            aoPreview.Document = loDocument
+            aoPreview.ShowDialog()
+        End If
     End Sub
+
+    ''' <summary>
+    ''' The value of the field asName as it sorts as text: money and int fields by their value,
+    ''' date fields by their date, other fields as they are stored.
+    ''' </summary>
+    Private Function ReportSortKey(ByVal adr As DataRecord, ByVal asName As String) As String
+        Dim lsValue As String = GetFieldValue(adr, asName)
+        Dim fld As FieldDefinition
+        For Each fld In aFieldDefinitions
+            If LCase(fld.Name) = LCase(asName) Then
+                Select Case fld.Type
+                    Case "money", "int"
+                        ' Shifted so that negative values sort before positive ones too.
+                        Return Format(CDec(Val(StripAlpha(lsValue))) + 1000000000000000D, "00000000000000000.00")
+                    Case "date"
+                        If IsDate(lsValue) Then Return Format(CDate(lsValue), "yyyyMMdd")
+                        Return ""
+                End Select
+            End If
+        Next
+        Return lsValue
+    End Function
 
     Private Sub ReportBeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs)
         ReportLine = 0

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Edits one [ReportN] section of the .def: its title, the fields ticked (in field order) and the
-''' sort field. The main window's Reports menu is refreshed on save.
+''' Edits one [ReportN] section of the .def: its title, the fields ticked (those it had keep their
+''' order, new ones follow in field order) and the sort field. The main window's Reports menu is refreshed on save.
 ''' </summary>
 Public Class frmSetupDialog
 
@@ -38,13 +38,19 @@ Public Class frmSetupDialog
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Dim lsSection As String = "Report" & cboReport.Text
         Dim lsFields As String = ""
+        Dim lsName As String
         Dim i As Integer
         If Trim(txtTitle.Text) = "" Or chklstFields.CheckedIndices.Count = 0 Then
             MsgBox("Enter a title and tick at least one field.", MsgBoxStyle.OkOnly, "Info")
             Exit Sub
         End If
+        For Each lsName In Split(GetIniValue(CurrentDatabasePath, lsSection, "Fields", ""), ",")
+            For Each i In chklstFields.CheckedIndices
+                If LCase(Trim(lsName)) = LCase(CType(aFieldDefinitions(i), FieldDefinition).Name) Then lsFields = lsFields & "," & CType(aFieldDefinitions(i), FieldDefinition).Name
+            Next
+        Next
         For Each i In chklstFields.CheckedIndices
-            lsFields = lsFields & "," & CType(aFieldDefinitions(i), FieldDefinition).Name
+            If InStr(LCase(lsFields) & ",", "," & LCase(CType(aFieldDefinitions(i), FieldDefinition).Name) & ",") = 0 Then lsFields = lsFields & "," & CType(aFieldDefinitions(i), FieldDefinition).Name
         Next
         SaveIniValue(CurrentDatabasePath, lsSection, "Title", Trim(txtTitle.Text))
         SaveIniValue(CurrentDatabasePath, lsSection, "Fields", Mid(lsFields, 2))

@@ -79,6 +79,7 @@ Public Module modMain
 	''' with a password opens only when it is given; otherwise nothing changes and False returns.
 	''' </summary>
 	Public Function LoadDefinitionFile(ByVal asPath As String) As Boolean
+		asPath = Path.GetFullPath(asPath)
 		Dim lsPassword As String = GetIniValue(asPath, "Collection", "Password", "")
 		If lsPassword <> "" Then
 			If InputBox("Password for " & Path.GetFileNameWithoutExtension(asPath) & ":", "Password") <> lsPassword Then
@@ -295,14 +296,15 @@ Public Module modMain
 	End Function
 
 	''' <summary>
-	''' A data file line holds the fields as Name=value joined by a Tab, with "\n" for a line break.
+	''' A data file line holds the fields as Name=value joined by a Tab, with "\n" for a line break
+	''' and "\\" for a backslash.
 	''' </summary>
 	Private Function RecordFromLine(ByVal asLine As String) As DataRecord
 		Dim loRecord As New DataRecord
 		Dim lsField As String
 		loRecord.Fields = New ArrayList
 		For Each lsField In Split(asLine, vbTab)
-			If lsField <> "" Then loRecord.Fields.Add(Replace(lsField, "\n", vbCrLf))
+			If lsField <> "" Then loRecord.Fields.Add(Text.RegularExpressions.Regex.Replace(lsField, "\\[\\n]", Function(m) If(m.Value = "\n", vbCrLf, "\")))
 		Next
 		loRecord.Name = ""
 		If aFieldDefinitions.Count > 0 Then loRecord.Name = GetFieldValue(loRecord, CType(aFieldDefinitions(0), FieldDefinition).Name)
@@ -329,7 +331,7 @@ Public Module modMain
 		Dim lsLine As String = ""
 		Dim lsName As String = ""
 		If Not adr Is Nothing Then
-			lsLine = Replace(Replace(Replace(Join(adr.Fields.ToArray(), vbTab), vbCrLf, "\n"), vbLf, "\n"), vbCr, "")
+			lsLine = Replace(Replace(Replace(Replace(Join(adr.Fields.ToArray(), vbTab), "\", "\\"), vbCrLf, "\n"), vbLf, "\n"), vbCr, "")
 			lsName = adr.Name
 		End If
 		ReplaceLine(lsFiles & "data.txt", asOldName, lsLine, True)

@@ -1,7 +1,7 @@
 #!/bin/sh
 # Stand-in for a printer: starts Debian's CUPS when it is not running and makes a cups-pdf queue
 # the default printer, since Mono prints and previews only through an installed printer. Printed
-# pages land as PDF files (cups-pdf's output folder, /var/spool/cups-pdf/ANONYMOUS as root).
+# pages land as PDF files in the printing user's ~/PDF (cups-pdf's Out folder; /root/PDF as root).
 set -e
 if ! lpstat -r 2>/dev/null | grep -q "is running"; then
   /usr/sbin/cupsd

@@ -19,7 +19,8 @@ Public Class ItemTests
         Assert.Equal("1", Field("txt", 6).Text)
         Assert.True(Field("txt", 0).Enabled And Not Main.lstItem.Enabled)
         Type(Field("txt", 0), "D4")
-        Type(Field("txt", 1), "fourth")
+        Field("txt", 1).Focus()
+        Field("txt", 1).Text = "fourth"
         Press(Main, Keys.F10)
         Assert.Equal("SELECT", Mode)
         Assert.Equal("A1,B2,C3,D4", ListItems())
@@ -35,6 +36,7 @@ Public Class ItemTests
         Press(Main.lstItem, Keys.Enter)
         Assert.Equal("EDIT", Mode)
         Type(Field("txt", 1), "second edition")
+        Type(Field("txt", 8), "see C:\notes\\n" & vbCrLf & "end")
         Tool("Save")
         Assert.Equal("SELECT", Mode)
         Assert.Equal("A1,B2,C3", ListItems())
@@ -42,7 +44,7 @@ Public Class ItemTests
         Dim f As frmMain2 = StartCollect(Def)
         f.lstItem.SelectedIndex = 1
         Assert.Equal("SECOND EDITION", f.GetControlByTypeAndNumber("txt", 1).Text)
-        Assert.Equal("old coin", f.GetControlByTypeAndNumber("txt", 8).Text)
+        Assert.Equal("see C:\notes\\n" & vbCrLf & "end", f.GetControlByTypeAndNumber("txt", 8).Text)
     End Sub
 
     <Fact>
@@ -129,6 +131,11 @@ Public Class ItemTests
         Tool("First")
         Assert.Equal("A1", Field("txt", 0).Text)
         File.AppendAllText(Path.Combine(Folder, "sampleindex.txt"), "D4" & vbLf)
+        Tool("Last")
+        Tool("Edit")
+        Tool("Refresh")
+        Assert.Equal("A1,B2,C3|C3", ListItems() & "|" & Field("txt", 0).Text)
+        Press(Main, Keys.Escape)
         Tool("Refresh")
         Assert.Equal("A1,B2,C3,D4", ListItems())
     End Sub

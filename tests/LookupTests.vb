@@ -93,6 +93,10 @@ Public Class LookupTests
         Answer(Click("Cancel"))
         Press(Field("txt", 4), Keys.F3)
         Assert.Equal(Format(New Date(2022, 5, 6), "d"), Field("txt", 4).Text)
+        Type(Field("txt", 4), "1/1/202")
+        Answer(Click("Cancel"))
+        Press(Field("txt", 4), Keys.F3)
+        Assert.Equal(Format(New Date(202, 1, 1), "d"), Field("txt", 4).Text)
     End Sub
 
     <Fact>

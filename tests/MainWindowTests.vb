@@ -26,6 +26,10 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub StartWithoutACommandLineOpensTheCollectionOpenedLast()
+        Directory.SetCurrentDirectory(Folder)
+        Main = StartCollect("Sample.def")
+        Directory.SetCurrentDirectory(Path.GetTempPath())
+        Assert.Equal("A1,B2,C3", ListItems())
         Assert.Equal(Def, GetDatabaseDefinition(GetSettingFromFile(REGAPP, "Settings", "LastDatabase", "")).Path)
     End Sub
 

@@ -27,6 +27,12 @@ Public Class ReportTests
         Preview(AddressOf Main.mnuReports001.PerformClick)
         Assert.Equal("Items by title|ID" & vbTab & "Title" & vbTab & "Category" & vbTab & "Price|A1" & vbTab & "FIRST BOOK" & vbTab & "Books" & vbTab & "$1.50|" & _
             "B2" & vbTab & "SECOND" & vbTab & "Coins" & vbTab & "|C3" & vbTab & "THIRD" & vbTab & "Stamps" & vbTab, Lines())
+        File.AppendAllText(Data, "ID=D4" & vbTab & "Price=$20.00" & vbTab & "Acquired=12/01/2020" & vbLf & "ID=E5" & vbTab & "Price=$5.00" & vbTab & "Acquired=2/1/2020" & vbLf)
+        For Each lsSortBy As String In New String() {"Price", "Acquired"}
+            SaveIniValue(Def, "Report1", "SortBy", lsSortBy)
+            Preview(AddressOf Main.mnuReports001.PerformClick)
+            Assert.EndsWith("|A1" & vbTab & "FIRST BOOK" & vbTab & "Books" & vbTab & "$1.50|E5" & vbTab & vbTab & vbTab & "$5.00|D4" & vbTab & vbTab & vbTab & "$20.00", Lines())
+        Next
     End Sub
 
     <Fact>
@@ -36,11 +42,15 @@ Public Class ReportTests
             loItems.Add("ID=N" & CStr(i) & vbTab & "Title=T" & CStr(i))
         Next
         File.WriteAllLines(Data, CType(loItems.ToArray(GetType(String)), String()))
+        SaveIniValue(Def, "Report2", "SortBy", "")
         Preview(AddressOf Main.mnuReports002.PerformClick)
         Dim loPreview As New PreviewPrintController
         Main.PrintPreviewDialog1.Document.PrintController = loPreview
         Main.PrintPreviewDialog1.Document.Print()
         Assert.Equal(152, Main.ReportLines.Count)
+        For i As Integer = 2 To 151
+            Assert.Equal(vbTab & "N" & CStr(i - 1) & vbTab & "T" & CStr(i - 1), Main.ReportLines(i))
+        Next
         Assert.True(loPreview.GetPreviewPageInfo().Length > 2)
     End Sub
 
@@ -55,14 +65,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub PrintPreviewsTheDetailedReportOfTheSelectedItemOnly()
-        Main.lstItem.SelectedIndex = 2
-        Preview(Sub() Tool("Print"))
-        Assert.Equal("Detailed report|ID: C3|Title: THIRD|Category: Stamps|Color: |Acquired: |Price: |Quantity: |Signed: |Notes: |Picture: |", Lines())
-    End Sub
-
-    <Fact>
-    Public Sub TheChosenPrinterPrintsTheReport()
+    Public Sub PrintPrintsTheSelectedItemOnTheChosenPrinter()
         Dim lsPrinter As String = ""
         Dim lsPdfs() As String = {Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), "/var/spool/cups-pdf/ANONYMOUS"}
         Dim liBefore As Integer = CountFiles(lsPdfs)
@@ -73,18 +76,16 @@ Public Class ReportTests
                    ClickButton(f, "OK")
                End Sub)
         Main.mnuSelectPrinter.PerformClick()
-        Preview(AddressOf Main.mnuReports001.PerformClick)
+        Main.lstItem.SelectedIndex = 2
+        Tool("Print")
         Assert.Equal("PDF", lsPrinter)
-        Assert.Equal(lsPrinter, Main.PrintPreviewDialog1.Document.PrinterSettings.PrinterName)
-        ' What the preview's Print button does (Mono's preview leaves it undone).
-        Main.PrintPreviewDialog1.Document.PrintController = New StandardPrintController
-        Main.PrintPreviewDialog1.Document.Print()
+        Assert.Equal("Detailed report|ID: C3|Title: THIRD|Category: Stamps|Color: |Acquired: |Price: |Quantity: |Signed: |Notes: |Picture: |", Lines())
         For i As Integer = 1 To 100
             If NewestPdf(lsPdfs, liBefore) <> "" Then Exit For
             Threading.Thread.Sleep(200)
         Next
         Dim loText As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & NewestPdf(lsPdfs, liBefore) & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Assert.Contains("Items by title", loText.StandardOutput.ReadToEnd())
+        Assert.Contains("Title: THIRD", loText.StandardOutput.ReadToEnd())
     End Sub
 
     ''' <summary>
@@ -116,8 +117,14 @@ Public Class ReportTests
                    s.chklstFields.SetItemChecked(0, True)
                    s.cboSortBy.SelectedIndex = 5
                    ClickButton(f, "Save")
-               End Sub, Click("OK"))
+               End Sub, Click("OK"), Sub(f)
+                                          CType(f, frmSetupDialog).cboReport.SelectedIndex = 1
+                                          CType(f, frmSetupDialog).chklstFields.SetItemChecked(5, True)
+                                          ClickButton(f, "Save")
+                                      End Sub)
         Main.mnuSetupReportDialog.PerformClick()
+        Main.mnuSetupReportDialog.PerformClick()
+        Assert.Equal("Category,ID,Title,Price", GetIniValue(Def, "Report2", "Fields", ""))
         Assert.Equal("Items by title|ID,Title,Category,Price|Title", lsLoaded)
         Assert.Equal("Enter a title and tick at least one field.", Messages(0))
         Assert.Equal("ID,Price", GetIniValue(Def, "Report3", "Fields", ""))

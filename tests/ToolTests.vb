@@ -95,14 +95,18 @@ Public Class ToolTests
         Assert.Equal("", GetIniValue(Def, "Collection", "Password", ""))
         Answer(Reply("secret"), Reply("secret"))
         Main.mnuSetPassword.PerformClick()
+        Answer(Click("Cancel"), Click("No"), Reply("new"), Click("Cancel"))
+        Main.mnuSetPassword.PerformClick()
+        Main.mnuSetPassword.PerformClick()
+        Assert.Equal("secret", GetIniValue(Def, "Collection", "Password", ""))
         Answer(Reply("wrong"), Click("OK"))
         Assert.Null(StartCollect(Def))
         Answer(Reply("secret"))
         Assert.NotNull(StartCollect(Def))
-        Answer(Reply(""), Reply(""))
+        Answer(Reply(""), Click("Yes"))
         Main.mnuSetPassword.PerformClick()
         Assert.NotNull(StartCollect(Def))
-        Assert.Equal("The two passwords differ.|Wrong password.", Join(Messages.ToArray(), "|"))
+        Assert.Equal("The two passwords differ.|Remove the password?|Wrong password.|Remove the password?", Join(Messages.ToArray(), "|"))
     End Sub
 
     <Fact>
