@@ -60,28 +60,28 @@ Public Class frmBackup
 		SaveBackupPath(CurrentDatabaseName, txtPath.Text)
 
 		' CopyFile puts its own "\" between folder and file name.
-		Backup(StripBackSlash(PathName(CurrentDatabasePath)), StripBackSlash(txtPath.Text))
+		Dim lbDone As Boolean = Backup(StripBackSlash(PathName(CurrentDatabasePath)), StripBackSlash(txtPath.Text))
 		btnBackup.Enabled = True
-		MsgBox("Backup complete.", MsgBoxStyle.OkOnly, "Info")
+		If lbDone Then MsgBox("Backup complete.", MsgBoxStyle.OkOnly, "Info")
 		Me.Close()
 
 	End Sub
 
 	''' <summary>
 	''' Copies the data file, then the index, the lookup files and the images. A False from CopyFile
-	''' stops the backup and closes the window.
+	''' stops the backup and closes the window. Returns False when the backup stopped.
 	''' </summary>
-	Private Sub Backup(ByVal asFromPath As String, ByVal asToPath As String)
+	Private Function Backup(ByVal asFromPath As String, ByVal asToPath As String) As Boolean
 		' --------------------------------------------------
 		' Copy the files to the backup path
 		' --------------------------------------------------
 		If Not CopyFile(CollectionType & "data.txt", asFromPath, asToPath) Then
 			Me.Close()
-			Return
+			Return False
 		End If
 		If Not CopyFile(CollectionType & "index.txt", asFromPath, asToPath) Then
 			Me.Close()
-			Return
+			Return False
 		End If
 
 		Dim lFieldDefinition As FieldDefinition
@@ -93,7 +93,7 @@ Public Class frmBackup
 			If lFieldDefinition.Lookup Then
 				If Not CopyFile(lFieldDefinition.Name & ".txt", asFromPath, asToPath) Then
 					Me.Close()
-					Return
+					Return False
 				End If
 			End If
 		Next
@@ -108,7 +108,7 @@ Public Class frmBackup
 				Directory.CreateDirectory(lsToImagePath)
 			Catch ex As Exception
 				ShowErrorMessage(ex)
-				Return
+				Return False
 			End Try
 		End If
 
@@ -140,8 +140,9 @@ Public Class frmBackup
 								' An empty value means the record has no image.
 								If lsFilename <> "" Then
 									If Not CopyFile(lsFilename, lsFromImagePath, lsToImagePath) Then
+										DataFileClose()
 										Me.Close()
-										Return
+										Return False
 									End If
 								End If
 							End If
@@ -153,8 +154,9 @@ Public Class frmBackup
 			End If
 		Loop
 		DataFileClose()
+		Return True
 
-	End Sub
+	End Function
 
 	''' <summary>
 	''' Returns True when the source file is absent or was copied. An existing backup copy is

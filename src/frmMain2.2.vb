@@ -316,9 +316,8 @@ Partial Public Class frmMain2
 									System.IO.File.Copy(sDefaultFilePath, sTextFilePath)
 								Catch e
 									ShowErrorMessage(e)
-									' Exit For ends the whole loop, so no controls are built for
-									' this field or any later one.
-									Exit For
+									' The list is then read from the default file itself.
+									sTextFilePath = sDefaultFilePath
 								End Try
 							Else
 								' Must create a blank file.

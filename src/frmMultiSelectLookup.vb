@@ -126,14 +126,13 @@ Public Class frmMultiSelectLookup
             Else
                 'File does not exist so create it by opening it for output
                 fn = FreeFile()
-                ' With no default file, an empty lookup file is created and loading stops here.
+                ' With no default file, an empty lookup file is created and read below.
                 FileOpen(fn, LookupFile, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
                 ' fo and fc are bumped on every open and close. Keep each FileOpen and FileClose
                 ' paired with its increment.
                 fo = fo + 1
                 FileClose(fn)
                 fc = fc + 1
-                Exit Sub
             End If
 
         End If

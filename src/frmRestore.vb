@@ -60,21 +60,22 @@ Public Class frmRestore
 
         ' Trailing backslashes are stripped because CopyFile joins folder and file with its own
         ' backslash.
-        Restore(StripBackSlash(txtPath.Text), StripBackSlash(PathName(CurrentDatabasePath)))
+        Dim lbDone As Boolean = Restore(StripBackSlash(txtPath.Text), StripBackSlash(PathName(CurrentDatabasePath)))
 
         btnRestore.Enabled = True
 
         ofrmMain2.LoadData()
-        MsgBox("Restore complete.", MsgBoxStyle.OKOnly, "Info")
+        If lbDone Then MsgBox("Restore complete.", MsgBoxStyle.OKOnly, "Info")
 
         Me.Close()
     End Sub
 
     ''' <summary>
     ''' Copies in order: data, index, lookup lists, then the images named in the records. A copy
-    ''' error the user declines to continue past closes the dialog.
+    ''' error the user declines to continue past closes the dialog. Returns False when the restore
+    ''' stopped.
     ''' </summary>
-    Private Sub Restore(ByVal asFromPath As String, ByVal asToPath As String)
+    Private Function Restore(ByVal asFromPath As String, ByVal asToPath As String) As Boolean
         Dim loDataRec As DataRecord
         Dim i As Integer
         Dim loFieldDef As FieldDefinition
@@ -89,13 +90,13 @@ Public Class frmRestore
         ' data
         If Not CopyFile(CollectionType & "data.txt", asFromPath, asToPath) Then
             Me.Close()
-            Exit Sub
+            Return False
         End If
 
         ' index
         If Not CopyFile(CollectionType & "index.txt", asFromPath, asToPath) Then
             Me.Close()
-            Exit Sub
+            Return False
         End If
 
         ' lookup fields
@@ -105,7 +106,7 @@ Public Class frmRestore
                 ' Each lookup field keeps its list in a file named after the field.
                 If Not CopyFile(loFieldDef.Name & ".txt", asFromPath, asToPath) Then
                     Me.Close()
-                    Exit Sub
+                    Return False
                 End If
             End If
         Next i
@@ -120,7 +121,7 @@ Public Class frmRestore
                 Directory.CreateDirectory(lsToPath)
             Catch lx
                 ShowErrorMessage(lx)
-                Exit Sub
+                Return False
             End Try
         End If
 
@@ -145,8 +146,9 @@ Public Class frmRestore
                                 lsFile = Mid$(lsValue, Len(loFieldDef.Name) + 2)
                                 If lsFile <> "" Then
                                     If Not CopyFile(lsFile, lsFromPath, lsToPath) Then
+                                        DataFileClose()
                                         Me.Close()
-                                        Exit Sub
+                                        Return False
                                     End If
                                 End If
                             End If
@@ -158,7 +160,8 @@ Public Class frmRestore
         Loop
 
         DataFileClose()
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' A missing source file is not an error and returns True. An existing target is overwritten.

@@ -73,6 +73,11 @@ Public Class LookupTests
         Assert.Equal("Blue, Green, Yellow", Field("txt", 3).Text)
         Assert.Equal("Blue,Green,Red,Yellow", ListFile("Colors"))
         Assert.True(Main.ChangesMade)
+        File.Delete(Path.Combine(Folder, "Colors.txt"))
+        Answer(Click("Select"))
+        Press(Field("txt", 3), Keys.F3)
+        Assert.Equal("Blue, Green, Yellow", Field("txt", 3).Text)
+        Assert.Equal("Blue,Green,Yellow", ListFile("Colors"))
     End Sub
 
     <Fact>

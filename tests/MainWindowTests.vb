@@ -22,13 +22,19 @@ Public Class MainWindowTests
         Assert.True(Field("lbl", 0).Visible And Field("txt", 0).Visible And Not Field("txt", 0).Enabled)
         Assert.True(Main.ToolBar1.Buttons(0).Enabled And Main.ToolBar1.Buttons(8).Enabled)
         Assert.False(Main.ToolBar1.Buttons(7).Enabled Or Main.ToolBar1.Buttons(11).Enabled)
+        File.Delete(Path.Combine(Folder, "Category.txt"))
+        Directory.CreateDirectory(Path.Combine(Folder, "Category.txt", "Category.default"))
+        Answer(Click("OK"))
+        Main = StartCollect(Def)
+        Assert.Equal(5, CType(Field("cbo", 2), ComboBox).Items.Count)
+        Assert.Equal("Picture", Field("lbl", 9).Text)
     End Sub
 
     <Fact>
     Public Sub StartWithoutACommandLineOpensTheCollectionOpenedLast()
         Directory.SetCurrentDirectory(Folder)
         Main = StartCollect("Sample.def")
-        Directory.SetCurrentDirectory(Path.GetTempPath())
+        Directory.SetCurrentDirectory(AppContext.BaseDirectory)
         Assert.Equal("A1,B2,C3", ListItems())
         Assert.Equal(Def, GetDatabaseDefinition(GetSettingFromFile(REGAPP, "Settings", "LastDatabase", "")).Path)
     End Sub

@@ -52,6 +52,11 @@ Public Class ToolTests
             Assert.Equal(File.ReadAllText(Path.Combine(Folder, lsFile)), File.ReadAllText(Path.Combine(lsBackup, lsFile)))
         Next
         Assert.Equal(lsBackup, GetBackupPath("Sample"))
+        Directory.Delete(Path.Combine(lsBackup, "images"), True)
+        File.WriteAllText(Path.Combine(lsBackup, "images"), "")
+        Answer(Click("Backup"), Click("OK"))
+        Main.mnuBackup.PerformClick()
+        Assert.Equal(4, Messages.Count)
     End Sub
 
     <Fact>
@@ -74,6 +79,11 @@ Public Class ToolTests
         Assert.Equal("The path you entered does not exist.|Restore complete.", Join(Messages.ToArray(), "|"))
         Assert.Equal("Z9", ListItems())
         Assert.True(File.Exists(Path.Combine(Folder, "images", "Z9_Picture.png")))
+        Directory.Delete(Path.Combine(Folder, "images"), True)
+        File.WriteAllText(Path.Combine(Folder, "images"), "")
+        Answer(Click("Restore"), Click("OK"))
+        Main.mnuRestore.PerformClick()
+        Assert.Equal(3, Messages.Count)
     End Sub
 
     <Fact>
