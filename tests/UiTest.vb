@@ -115,11 +115,19 @@ Public MustInherit Class UiTest
     End Function
 
     ''' <summary>
-    ''' An answer for Mono's file dialog: types the path and opens it.
+    ''' An answer for Mono's file dialog: goes to the Personal folder first (the folder it
+    ''' remembers may be gone, and then a typed path is not opened), types the path and opens it.
+    ''' A folder selected in the dialog's list would be opened instead, so none is.
     ''' </summary>
     Protected Shared Function OpenFile(ByVal asPath As String) As Action(Of Form)
         Return Sub(f)
                    For Each c As Control In f.Controls
+                       For Each b As Control In c.Controls
+                           If b.Text = "Personal" Then Raise(b, "OnClick", EventArgs.Empty)
+                       Next
+                   Next
+                   For Each c As Control In f.Controls
+                       If TypeOf c Is ListView Then CType(c, ListView).SelectedItems.Clear()
                        If TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle <> ComboBoxStyle.DropDownList Then c.Text = asPath
                    Next
                    ClickButton(f, "Open")
