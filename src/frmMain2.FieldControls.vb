@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On 
 
-Imports VB = Microsoft.VisualBasic
 Partial Public Class frmMain2
 	Inherits System.Windows.Forms.Form
 	
@@ -14,7 +13,6 @@ Partial Public Class frmMain2
 		Dim iFN As Integer
 		Dim sLine As String
 		Dim e As Exception
-		Dim iFNlist() As Integer
 		
 		For i = 0 To aFieldDefinitions.Count - 1
 			fld = aFieldDefinitions.Item(i)
@@ -23,7 +21,7 @@ Partial Public Class frmMain2
 			If fld.Lookup And (fld.AllowMultiple = False) Then
 				' Names are compared case-insensitively. Exit For below means only the first
 				' matching field is refreshed.
-				If VB.LCase(fld.Name) = VB.LCase(asDataName) Then
+				If LCase(fld.Name) = LCase(asDataName) Then
 					' Refresh list.
 					cbo = GetControlByTypeAndNumber("cbo", i)
 					cbo.Items.Clear()
@@ -55,11 +53,7 @@ Partial Public Class frmMain2
 							' fo and fc count opens and closes. Every FileOpen here is paired with
 							' one FileClose and both counters move together.
 							fo = fo + 1
-							ReDim iFNlist(0)
-							iFNlist(0) = iFN
-							' FileClose takes an array of file numbers, so the single number is
-							' wrapped in a one-element array.
-							FileClose(iFNlist)
+							FileClose(iFN)
 							fc = fc + 1
 							' The new file is empty, so the combo is left holding only "(none)".
 							Exit Sub
@@ -76,17 +70,12 @@ Partial Public Class frmMain2
 							cbo.Items.Add(sLine)
 						End If
 					Loop 
-					ReDim iFNlist(0)
-					iFNlist(0) = iFN
-					FileClose(iFNlist)
+					FileClose(iFN)
 					fc = fc + 1
 					Exit For
 				End If
 			End If
 		Next i
-		
-		If abRedrawPage Then
-		End If
 		
 	End Sub
 	
@@ -123,7 +112,6 @@ Partial Public Class frmMain2
 		Dim e As Exception
 		Dim txtGeneral As System.Windows.Forms.TextBox
 		Dim btnLookupField As System.Windows.Forms.PictureBox
-		Dim iFNlist() As Integer
 		Dim sFieldType As String
 		
 		' Widths are in pixels at 10 per character, capped at 15 characters. Len 8 gives 80 and
@@ -201,7 +189,7 @@ Partial Public Class frmMain2
 					pnlWork.Controls.Add(txtImage)
 					btnLookupImage = New System.Windows.Forms.PictureBox
 					btnLookupImage.Name = "btnAddPic" & CStr(i)
-					btnLookupImage.SizeMode = 2
+					btnLookupImage.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
 					btnLookupImage.Image = Me.ImageList1.Images(2) 'attach.ico
 					btnLookupImage.Visible = False
 					AddHandler btnLookupImage.Click, AddressOf ProcessLookupImageButton
@@ -211,13 +199,13 @@ Partial Public Class frmMain2
 					btnZoomImage.Text = "Zoom"
 					btnZoomImage.Image = Me.ImageList1.Images(0) '"Lookup"
 					btnZoomImage.Visible = False
-					btnZoomImage.SizeMode = 2
+					btnZoomImage.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
 					AddHandler btnZoomImage.Click, AddressOf ProcessZoomImageButton
 					pnlWork.Controls.Add(btnZoomImage)
 					btnResetImage = New System.Windows.Forms.PictureBox
 					btnResetImage.Name = "btnReset" & CStr(i)
 					btnResetImage.Text = "Reset"
-					btnResetImage.SizeMode = 2
+					btnResetImage.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
 					btnResetImage.Image = Me.ImageList1.Images(3) 'refresh.ico
 					btnResetImage.Visible = False
 					AddHandler btnResetImage.Click, AddressOf ProcessResetImageButton
@@ -231,7 +219,7 @@ Partial Public Class frmMain2
 					txtNote.Width = iMaxColumnWidthInChars * iColumnWidth
 					txtNote.Height = 70
 					txtNote.Multiline = True
-					txtNote.ScrollBars = 2
+					txtNote.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
 					txtNote.TabIndex = i
 					txtNote.BringToFront()
 					txtNote.Visible = False
@@ -243,7 +231,7 @@ Partial Public Class frmMain2
 					btnLookupNote.Name = "btnExpand" & CStr(i)
 					' Placed just right of the note box, relative to its position at this point.
 					btnLookupNote.Left = txtNote.Left + txtNote.Width + 1
-					btnLookupNote.SizeMode = 2
+					btnLookupNote.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
 					btnLookupNote.Image = Me.ImageList1.Images(0) '"Lookup"
 					btnLookupNote.TabIndex = i
 					btnLookupNote.Visible = False
@@ -281,7 +269,7 @@ Partial Public Class frmMain2
 					pnlWork.Controls.Add(txtDate)
 					btnLookupDate = New System.Windows.Forms.PictureBox
 					btnLookupDate.Name = "btnLookupDate" & CStr(i)
-					btnLookupDate.SizeMode = 2
+					btnLookupDate.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
 					btnLookupDate.Image = Me.ImageList1.Images(1)
 					btnLookupDate.TabIndex = i
 					btnLookupDate.Visible = False
@@ -324,9 +312,7 @@ Partial Public Class frmMain2
 								iFN = FreeFile
 								FileOpen(iFN, sTextFilePath, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
 								fo = fo + 1
-								ReDim iFNlist(0)
-								iFNlist(0) = iFN
-								FileClose(iFNlist)
+								FileClose(iFN)
 								' Execution falls through and reads the empty file, so the combo
 								' ends up with only "(none)".
 								fc = fc + 1
@@ -345,9 +331,7 @@ Partial Public Class frmMain2
 								cboField.Items.Add(sLine)
 							End If
 						Loop 
-						ReDim iFNlist(0)
-						iFNlist(0) = iFN
-						FileClose(iFNlist)
+						FileClose(iFN)
 						fc = fc + 1
 						AddHandler cboField.Leave, AddressOf ProcessComboChangesMade
 						AddHandler cboField.Enter, AddressOf ProcessEnterCombo
@@ -356,7 +340,7 @@ Partial Public Class frmMain2
 						btnAddItem = New System.Windows.Forms.PictureBox
 						btnAddItem.Name = "btnAddItem" & CStr(i)
 						btnAddItem.Visible = False
-						btnAddItem.SizeMode = 2
+						btnAddItem.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
 						btnAddItem.Image = Me.ImageList1.Images(2) '"AddItem"
 						AddHandler btnAddItem.Click, AddressOf ProcessAddItemButton
 						pnlWork.Controls.Add(btnAddItem)
@@ -394,7 +378,7 @@ Partial Public Class frmMain2
 						If fld.Lookup And fld.AllowMultiple Then
 							btnLookupField = New System.Windows.Forms.PictureBox
 							btnLookupField.Name = "btnLookup" & CStr(i)
-							btnLookupField.SizeMode = 2
+							btnLookupField.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
 							btnLookupField.Image = Me.ImageList1.Images(0) '"Lookup"
 							btnLookupField.TabIndex = i
 							btnLookupField.Visible = False
