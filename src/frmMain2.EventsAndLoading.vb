@@ -1,15 +1,13 @@
 Option Strict Off
 Option Explicit On
 
-Imports VB = Microsoft.VisualBasic
 Imports System.IO
-Imports System.Drawing.Printing
 
 Partial Public Class frmMain2
 	Inherits System.Windows.Forms.Form
 
 	Private Sub ProcessLookupButton(ByVal sender As Object, ByVal ev As EventArgs)
-		' locate and set focus on the proper textbox
+		' locate the proper textbox
 		Dim tb As TextBox
 		Dim i As Integer
 		Dim iThisControlNumber As Integer
@@ -78,7 +76,7 @@ Partial Public Class frmMain2
 	End Sub
 	
 	Private Sub ProcessLookupDateButton(ByVal sender As Object, ByVal ev As EventArgs)
-		' locate and set focus on the proper textbox
+		' locate the proper textbox
 		Dim tb As TextBox
 		Dim i As Integer
 		Dim iThisControlNumber As Integer
@@ -123,7 +121,6 @@ Partial Public Class frmMain2
 		Dim tb As TextBox
 		Dim fNotes As frmNotes
 		Dim pni As PictureBox
-		Dim strName As String
 		Dim iThisControlNumber As Integer
 		pni = CType(sender, PictureBox)
 		iThisControlNumber = GetControlNumber(pni.Name)
@@ -131,7 +128,6 @@ Partial Public Class frmMain2
 		Dim fd As FieldDefinition
 		fd = CType(aFieldDefinitions.Item(iThisControlNumber), FieldDefinition)
 		
-		strName = fd.Name
 		LastItemAdded = ""
 		
 		fNotes = New frmNotes
@@ -204,15 +200,14 @@ Partial Public Class frmMain2
 		Me.Close()
 	End Sub
 	
-	Private Sub mnuSetupDialog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuSetupReportDialog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSetupReportDialog.Click
 		Dim fSetupDialog As New frmSetupDialog
 		fSetupDialog.oMainForm2 = Me
 		fSetupDialog.ShowDialog()
 	End Sub
 	
 	Private Sub frmMain2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-		Dim KeyCode As System.Windows.Forms.Keys = e.KeyCode
-		Select Case KeyCode
+		Select Case e.KeyCode
 			Case System.Windows.Forms.Keys.Escape
 				e.Handled = True
 
@@ -394,12 +389,12 @@ Partial Public Class frmMain2
 		' look for an index.txt file. If it doesn't exist then execute a search
 		' with no search criteria and build the file.
 		
-		Dim CurrentDatabaseFolder As String = StripBackSlash(PathName(CurrentDatabasePath)) & "\" & CollectionType & "index.txt"
+		Dim IndexFilePath As String = StripBackSlash(PathName(CurrentDatabasePath)) & "\" & CollectionType & "index.txt"
 		' The old index is deleted first so the rebuild starts from an empty file. If the delete
 		' fails, the old file stays and nothing is rebuilt.
-		If File.Exists(CurrentDatabaseFolder) Then
+		If File.Exists(IndexFilePath) Then
 			Try
-				File.Delete(CurrentDatabaseFolder)
+				File.Delete(IndexFilePath)
 			Catch ex As System.Exception
 				modMain.ShowErrorMessage(ex)
 				Exit Sub
@@ -409,7 +404,7 @@ Partial Public Class frmMain2
 		' suck up this non-indexed data and write it out to a newly created file.
 		Dim hFileOut As Integer
 		hFileOut = FreeFile()
-		FileOpen(hFileOut, CurrentDatabaseFolder, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
+		FileOpen(hFileOut, IndexFilePath, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
 		Dim tFD As FieldDefinition
 		Dim ctr1 As Integer
 		Try
@@ -494,18 +489,18 @@ Partial Public Class frmMain2
 			' if it exists. Otherwise just suck up the master and
 			' assume indexed file was deleted.
 
-			Dim CurrentDatabaseFolder As String
-			CurrentDatabaseFolder = StripBackSlash(PathName(CurrentDatabasePath)) & "\" & CollectionType & "index.txt"
-			If Not File.Exists(CurrentDatabaseFolder) Then
+			Dim IndexFilePath As String
+			IndexFilePath = StripBackSlash(PathName(CurrentDatabasePath)) & "\" & CollectionType & "index.txt"
+			If Not File.Exists(IndexFilePath) Then
 				BuildIndexFile()
 			End If
 			' Checked again because BuildIndexFile can exit early, for example when the old index
 			' cannot be deleted, and leave no file.
-			If File.Exists(CurrentDatabaseFolder) Then
+			If File.Exists(IndexFilePath) Then
 				Dim hFD As Integer
 				Dim strInput As String
 				hFD = FreeFile()
-				FileOpen(hFD, CurrentDatabaseFolder, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
+				FileOpen(hFD, IndexFilePath, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
 				Do While Not EOF(hFD)
 					strInput = LineInput(hFD)
 					' Blank lines in the index file are skipped.
@@ -574,9 +569,7 @@ Partial Public Class frmMain2
 			Exit Sub
 		End If
 		ClearForm()
-		Dim tDR As String
-		tDR = CStr(lstItem.Items.Item(lstItem.SelectedIndex))
-		ReadData(tDR)
+		ReadData(CStr(lstItem.Items.Item(lstItem.SelectedIndex)))
 		PutDataOnPage()
 	End Sub
 

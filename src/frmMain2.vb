@@ -4,10 +4,6 @@ Imports System.IO
 Imports System.Drawing.Printing
 Partial Public Class frmMain2
     Inherits System.Windows.Forms.Form
-#Region "Windows Form Designer generated code "
-
-#End Region
-
 #Region " Variable Declarations "
     Public ChangesMade As Boolean
     ''' <summary>
@@ -584,10 +580,6 @@ Partial Public Class frmMain2
 
     Private Sub mnuReports011_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuReports011.Click, mnuReports012.Click, mnuReports013.Click, mnuReports014.Click, mnuReports015.Click, mnuReports016.Click, mnuReports017.Click, mnuReports018.Click, mnuReports019.Click, mnuReports020.Click
         Report(PrintPreviewDialog1, Array.IndexOf(ReportMenus(), sender) + 1, False)
-    End Sub
-
-    Private Sub mnuSetupReportDialog_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSetupReportDialog.Click
-        mnuSetupDialog_Click(sender, e)
     End Sub
 
     Private Sub mnuBackup_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuBackup.Click
