@@ -1,18 +1,7 @@
 Option Explicit On 
 
-Imports System.ComponentModel
-Imports System.Windows.Forms
-
 Partial Public Class frmMain2
     Inherits System.Windows.Forms.Form
-
-#Region " Windows Form Designer generated code "
-
-#End Region
-
-#Region " Variable Declarations "
-
-#End Region
 
 #Region " General Subroutines "
 
@@ -65,7 +54,7 @@ Partial Public Class frmMain2
         Dim ctl As Control
         Dim fntNew As Font
         Dim bEnable As Boolean
-        Dim FieldDefinition As FieldDefinition
+        Dim fd As FieldDefinition
         Dim FieldNumber As Integer
         Dim picImage As PictureBox
         Dim txtField As TextBox
@@ -125,10 +114,10 @@ Partial Public Class frmMain2
                         If bEnable = True Then
                             'get the control number
                             FieldNumber = GetControlNumber(ctl.Name)
-                            FieldDefinition = CType(aFieldDefinitions(FieldNumber), FieldDefinition)
+                            fd = CType(aFieldDefinitions(FieldNumber), FieldDefinition)
 
                             'if field is required, make label color red, else leave it black
-                            If FieldDefinition.Required = True Then
+                            If fd.Required = True Then
                                 ctl.ForeColor = Color.Red
                             Else
                                 ctl.ForeColor = Color.Black
@@ -166,8 +155,6 @@ Partial Public Class frmMain2
                         If mode = "select" Then
                             ctl.Visible = False
                         Else
-                            FieldNumber = GetControlNumber(ctl.Name)
-
                             'don't hide btn's on cp options screen or intro screen
                             ctl.Visible = True
                         End If
