@@ -9,10 +9,7 @@ Public Class frmBackup
 			Me.Icon = AppIcon
 		End If
 
-		Dim lsDefaultPath As String = StripBackSlash(PathName(CurrentDatabasePath)) & "\backup"
-		Dim lsPath As String = lsDefaultPath
-
-		lsPath = GetBackupPath(CurrentDatabaseName)
+		Dim lsPath As String = GetBackupPath(CurrentDatabaseName)
 		' A stored "\" counts as no saved path.
 		If lsPath = "\" Then
 			lsPath = ""

@@ -21,14 +21,12 @@ Public Class frmRestore
     End Sub
 
     Private Sub frmRestore_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim lsPath As String
         Dim lsBackupPath As String
 
         If Not (AppIcon Is Nothing) Then
             Me.Icon = AppIcon
         End If
 
-        lsPath = StripBackSlash(PathName(CurrentDatabasePath)) & "\backup"
         lsBackupPath = GetBackupPath(CurrentDatabaseName)
         ' A stored path of just a backslash is treated as no saved path, so the box starts empty.
         If lsBackupPath = "\" Then lsBackupPath = ""
@@ -182,15 +180,15 @@ Public Class frmRestore
     End Function
 
     Private Sub btnLookup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLookup.Click
-        Dim lfrm As New FolderBrowserDialog
+        Dim loBrowse As New FolderBrowserDialog
 
-        lfrm.ShowNewFolderButton = True
-        lfrm.RootFolder = Environment.SpecialFolder.MyComputer
-        lfrm.Description = "Select Path to Restore From"
-        lfrm.ShowDialog()
+        loBrowse.ShowNewFolderButton = True
+        loBrowse.RootFolder = Environment.SpecialFolder.MyComputer
+        loBrowse.Description = "Select Path to Restore From"
+        loBrowse.ShowDialog()
 
-        If lfrm.SelectedPath <> "" Then
-            txtPath.Text = lfrm.SelectedPath
+        If loBrowse.SelectedPath <> "" Then
+            txtPath.Text = loBrowse.SelectedPath
         End If
     End Sub
 End Class
