@@ -66,10 +66,9 @@ Public Class frmMultiSelectLookup
             Me.Icon = AppIcon
         End If
 
-        'Allow form to be unloaded
+        ' Set before anything else, so any way of closing other than Select reads as cancelled.
         Collect.CancelMultiSelectLookup = True
 
-        ' Set before anything else, so any way of closing other than Select reads as cancelled.
         aSelected = New ArrayList
 
         'Get all the selected items in the current record
